@@ -30,6 +30,10 @@ Public Class Form1
     Dim NodoSelect As String
     Dim DirectList() As String
     Dim DirectoryCount As Long = 0
+    ''' <summary>
+    ''' The system drive's root: "C:\" on a standard Windows, "/" under Mono.
+    ''' </summary>
+    Dim DriveSistema As String = Path.GetPathRoot(Environment.SystemDirectory & Path.DirectorySeparatorChar)
 
     ' modifica del 13/06/2009 
     <StructLayout(LayoutKind.Sequential)> _
@@ -144,7 +148,7 @@ DEMO_VERS:
     End Sub
 
     ''' <summary>
-    ''' Lists every logical drive as a source and selects C:\ at the start.
+    ''' Lists every logical drive as a source and selects the system drive at the start.
     ''' </summary>
     Private Sub LoadTreeView1()
 
@@ -174,7 +178,7 @@ DEMO_VERS:
 
         Next dir
 
-        Dim SNodo As TreeNode = TreeView1.Nodes(TreeView1.Nodes.IndexOfKey("C:\"))
+        Dim SNodo As TreeNode = TreeView1.Nodes(TreeView1.Nodes.IndexOfKey(DriveSistema))
         TreeView1.SelectedNode = SNodo
 
         ' Viene sbloccato l'aggiornamento della treeview.
@@ -184,8 +188,8 @@ DEMO_VERS:
     End Sub
 
     ''' <summary>
-    ''' The destination tree leaves out CD drives and C:\, and the first remaining drive is
-    ''' selected.
+    ''' The destination tree leaves out CD drives and the system drive, and the first remaining
+    ''' drive is selected. Each key ends with a separator, as a drive's root does on Windows.
     ''' </summary>
     Private Sub LoadTreeView2()
 
@@ -196,11 +200,13 @@ DEMO_VERS:
         Dim Posizione As Integer = 0
         For Each driveInfo As IO.DriveInfo In driveInfos
             If driveInfo.DriveType <> IO.DriveType.CDRom Then
-                If driveInfo.Name <> "C:\" Then
+                If driveInfo.Name <> DriveSistema Then
                     Dim iconIndex As Integer = IconSystem.GetIcon.IndexTV(driveInfo.Name, False, False)
                     Dim FName As String = IconSystem.GetIcon.FileName
 
-                    AddDirectories2(TreeView2.Nodes.Insert(Posizione, driveInfo.Name, FName, iconIndex, iconIndex))
+                    Dim Radice As String = driveInfo.Name
+                    If Not Radice.EndsWith(Path.DirectorySeparatorChar) Then Radice = Radice & Path.DirectorySeparatorChar
+                    AddDirectories2(TreeView2.Nodes.Insert(Posizione, Radice, FName, iconIndex, iconIndex))
                     Posizione = Posizione + 1
                 End If
             End If
@@ -668,10 +674,10 @@ BypassoCopia:
             TreeView1.Enabled = False
             ' Compares the drive roots, e.g. "E:\" against "E:\", so a source on the same drive as
             ' the destination is rejected.
-            Dim Vericronodecop As String = PathDestinazione.Substring(0, 3)
-            Dim Verisronodecop As String = Name.Substring(0, 3)
+            Dim Vericronodecop As String = My.Computer.FileSystem.GetDriveInfo(PathDestinazione).Name
+            Dim Verisronodecop As String = My.Computer.FileSystem.GetDriveInfo(Name).Name
             If Vericronodecop = Verisronodecop Then
-                MsgBox("La destinazione [" & PathDestinazione.Substring(0, 3) & "], coincide con quello della sorgente: [" & Name.Substring(0, 3) & "]." & Chr(13) & "Impossibile copiare.", MsgBoxStyle.Critical, "Attenzione per la Copia")
+                MsgBox("La destinazione [" & Vericronodecop & "], coincide con quello della sorgente: [" & Verisronodecop & "]." & Chr(13) & "Impossibile copiare.", MsgBoxStyle.Critical, "Attenzione per la Copia")
                 If e.Node.Checked = True Then
                     e.Node.Checked = False
                 End If
@@ -799,7 +805,7 @@ BypassoCopia:
                 Label4.Text = "Sorgente:  " & Nodo.Name
                 Nodo.Checked = False
                 ListView1.Items.Clear()
-                SNodo = TreeView1.Nodes(TreeView1.Nodes.IndexOfKey("C:\"))
+                SNodo = TreeView1.Nodes(TreeView1.Nodes.IndexOfKey(DriveSistema))
                 TreeView1.SelectedNode = SNodo
                 aggListView(SNodo)
             End If
@@ -862,7 +868,7 @@ BypassoCopia:
                 Dim reader As IO.TextReader = IO.File.OpenText(ParentNom)
 
                 ' The first two lines are the date and the backup folder written by SaveList. Only
-                ' later lines containing ":\" are loaded as sources.
+                ' later lines holding a rooted path are loaded as sources.
                 Dim Data As String = reader.ReadLine    'Data
                 Dim PradrDest As String = reader.ReadLine   'Padre
                 Dim Parnadrn() As String = PradrDest.Split("\")
@@ -883,7 +889,7 @@ BypassoCopia:
                 While reader.Peek() >= 0
                     My.Application.DoEvents()
                     Dim line As String = reader.ReadLine
-                    If line.IndexOf(":\") <> -1 Then
+                    If Path.IsPathRooted(line) Then
                         ListBox1.Items.Add(line)
                     End If
                 End While
@@ -1142,18 +1148,18 @@ BypassoCopia:
                     ' A file is copied only when FileCompare reports a difference. The destination
                     ' keeps the source path minus its drive root, so "D:\Docs\a.txt" with
                     ' ParentDest "E:\Backup_2\" goes to "E:\Backup_2\Docs\a.txt".
-                    If Not FileCompare(file, ParentDest & file.Substring(3)) Then
+                    If Not FileCompare(file, ParentDest & file.Substring(Path.GetPathRoot(file).Length)) Then
                         Try
                             Dim F As New System.IO.FileInfo(file)
                             TotalLenghtFilesCopied = TotalLenghtFilesCopied + F.Length
-                            My.Computer.FileSystem.CopyFile(file, ParentDest & file.Substring(3), True)
+                            My.Computer.FileSystem.CopyFile(file, ParentDest & file.Substring(Path.GetPathRoot(file).Length), True)
                             NumFilesProcess = NumFilesProcess + 1
                             ToolStripStatusLabel1.Text = "Files in destinazione: " & file.Substring(file.LastIndexOfAny("\") + 1)
 
-                            writer2.WriteLine(ParentDest & file.Substring(3) & "  >>OK Copiato in destinazione.")
+                            writer2.WriteLine(ParentDest & file.Substring(Path.GetPathRoot(file).Length) & "  >>OK Copiato in destinazione.")
 
                         Catch
-                            writer2.WriteLine(ParentDest & file.Substring(3) & "  >>ERRORE  Non copiato in destinazione.")
+                            writer2.WriteLine(ParentDest & file.Substring(Path.GetPathRoot(file).Length) & "  >>ERRORE  Non copiato in destinazione.")
                         End Try
                     End If
                     My.Application.DoEvents()
@@ -1317,6 +1323,29 @@ BypassoCopia:
     End Function
 
     ''' <summary>
+    ''' Refreshes the list file of a backup: its lines go to LeggiCartelle in order, so a folder
+    ''' made since in a listed folder enters the list and one that is gone leaves it. The result is
+    ''' written back in the same format, each path once, and the file stays hidden as SaveList
+    ''' leaves it.
+    ''' </summary>
+    Private Sub NewDirectory(ByVal FlnameList As String)
+        DirectoryCount = 0
+        DirectList = Nothing
+        For Each LineList As String In File.ReadAllLines(FlnameList)
+            LeggiCartelle(LineList)
+        Next
+
+        ' Windows refuses to overwrite a hidden file, so the attribute is cleared first.
+        SetAttr(FlnameList, vbNormal)
+        Dim writer As IO.TextWriter = IO.File.CreateText(FlnameList)
+        For Each LineList As String In DirectList.Distinct()
+            writer.WriteLine(LineList)
+        Next
+        writer.Close()
+        SetAttr(FlnameList, vbHidden)
+    End Sub
+
+    ''' <summary>
     ''' Reads the list file of the selected backup and refills ListBox1 with only the source
     ''' directories that hold new or changed files. Their number and size are counted in
     ''' TotalFilesCopy and numByte.
@@ -1381,7 +1410,7 @@ BypassoCopia:
                         ' Rilevamento se le Directory hanno la stessa traccia sul disco dobbiamo verificare 
                         ' se siamo in presenza di un cdrom e quale.
 
-                        If Not Directory.Exists(StrLine.Remove(3)) Then
+                        If Not Directory.Exists(Path.GetPathRoot(StrLine)) Then
                             My.Application.DoEvents()
                             ListBox1.Items.Add(StrLine & "<---La Directory sorgente è di un dispositivo esterno. ")
                         Else
@@ -1389,7 +1418,7 @@ BypassoCopia:
                             For Each File As String In My.Computer.FileSystem.GetFiles(StrLine)
                                 My.Application.DoEvents()
                                 Dim newFileName As String
-                                newFileName = PathDestinazione & File.Substring(3)
+                                newFileName = PathDestinazione & File.Substring(Path.GetPathRoot(File).Length)
                                 If Not FileCompare(File, newFileName) Then
                                     '****** Conteggio della dimensione del file non copiato
                                     Dim F As New System.IO.FileInfo(File)
@@ -1568,8 +1597,7 @@ BypassoCopia:
         Dim dRep As String
         Dim PathDirReplaceBackup(Dirs.Length - 1) As String     'dichiaro quante sono le directory di backup prodotte
         For Each dirCorrente As String In Dirs
-            Dim Arrdir() As String = Split(dirCorrente, "\")
-            Dim outst As String = Arrdir(Arrdir.Count - 1)
+            Dim outst As String = Path.GetFileName(dirCorrente)
             If outst.IndexOf("Backup_") > -1 Then
                 Try
                     Posind = outst.Remove(0, 7) - 1       ' elimino del nome 'Backup' lasciandomi solo il numero
@@ -1590,7 +1618,7 @@ BypassoCopia:
             If dRep Is Nothing Then Continue For
 
             If File.Exists(dRep & "\" & "$ListBackup$\" & NamefileList) Then
-                dirStr = dRep.Substring(PercorsoDestinazione.Length)
+                dirStr = Path.GetFileName(dRep)
                 If dirStr = "Backup_" & nDir.ToString Then
                     nDir = nDir + 1
                 End If
@@ -1768,7 +1796,7 @@ BypassoCopia:
                     nTreeview.Nodes.RemoveByKey(TipoDriver.Name)
                 End If
                 If TreeView1.Nodes.Count > 1 Then
-                    Dim SNodo As TreeNode = nTreeview.Nodes(nTreeview.Nodes.IndexOfKey("C:\"))
+                    Dim SNodo As TreeNode = nTreeview.Nodes(nTreeview.Nodes.IndexOfKey(DriveSistema))
                     nTreeview.SelectedNode = SNodo
                     aggListView(SNodo)
                 End If

@@ -1,0 +1,18 @@
+Public NotInheritable Class AboutBox1
+
+    ''' <summary>
+    ''' The texts come from the assembly information in My.Application.Info.
+    ''' </summary>
+    Private Sub AboutBox1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.Text = String.Format("Informazioni su {0}", My.Application.Info.Title)
+        Me.LabelProductName.Text = My.Application.Info.Title
+        Me.LabelVersion.Text = String.Format("Versione {0}", My.Application.Info.Version.ToString)
+        Me.LabelCopyright.Text = My.Application.Info.Copyright
+        Me.LabelCompanyName.Text = My.Application.Info.CompanyName
+        Me.TextBoxDescription.Text = My.Application.Info.Description
+    End Sub
+
+    Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
+        Me.Close()
+    End Sub
+End Class
