@@ -8,9 +8,14 @@ Public Class Attendi_Rimozione
     Public PassaPath As String = ""
 
     ''' <summary>
-    ''' Once the label is shown, the folder is removed with its content and the dialog closes.
+    ''' Each time the dialog shows, the folder is removed with its content once the label is
+    ''' drawn, and the dialog closes.
     ''' </summary>
-    Private Sub Attendi_Rimozione_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub Attendi_Rimozione_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Me.Visible Then Me.BeginInvoke(New MethodInvoker(AddressOf Rimuovi))
+    End Sub
+
+    Private Sub Rimuovi()
         Me.Refresh()
         Try
             Directory.Delete(PassaPath, True)

@@ -1196,8 +1196,10 @@ BypassoCopia:
         ToolStripStatusLabel1.Text = "Processo Backup terminato."
         writer2.Close()
         Try
-            ' Sound files are optional; a missing file or playback error is ignored.
+            ' Sound files are optional; a missing file or playback error is ignored. Load reads the
+            ' file here, as Mono's Play would only on another thread, out of this Try.
             MessageSound.SoundLocation = Directory_Corrente & "\Sound\NewMessage.wav"
+            MessageSound.Load()
             MessageSound.Play()
         Catch
         End Try
@@ -1467,6 +1469,7 @@ BypassoCopia:
                     ListBox1.Items.Add("Aggiornare lo stato del programma")
                     Try
                         MessageSound.SoundLocation = Directory_Corrente & "\Sound\Speech Off.wav"
+                        MessageSound.Load()
                         MessageSound.Play()
                     Catch
                     End Try
@@ -1474,6 +1477,7 @@ BypassoCopia:
                 Else
                     Try
                         MessageSound.SoundLocation = Directory_Corrente & "\Sound\Speech On.wav"
+                        MessageSound.Load()
                         MessageSound.Play()
                     Catch
                     End Try
