@@ -1559,7 +1559,19 @@ BypassoCopia:
         End If
 
         If File.Exists(ParentNom) Then
-            Process.Start(ParentNom)
+            ApriFile(ParentNom)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Opens a file with the desktop's associated program. Mono's Process.Start(file) finds
+    ''' xdg-open but does not run it, so there the opener is started by name.
+    ''' </summary>
+    Private Sub ApriFile(ByVal NomeFile As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", "'" & NomeFile & "'")
+        Else
+            Process.Start(NomeFile)
         End If
     End Sub
 
@@ -1908,14 +1920,14 @@ Passclr:
     Private Sub Guida_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Guida.Click
         Dim NameFile As String = Directory_Corrente & "\Guida Copia file.chm"
         If File.Exists(NameFile) Then
-            Process.Start(NameFile)
+            ApriFile(NameFile)
         End If
     End Sub
 
     Private Sub ToolStripMenuGuida_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuGuida.Click
         Dim NameFile As String = Directory_Corrente & "\Guida Copia file.chm"
         If File.Exists(NameFile) Then
-            Process.Start(NameFile)
+            ApriFile(NameFile)
         End If
     End Sub
 
