@@ -3,6 +3,7 @@
 #   bash run.sh [CARTELLA]   builds what is missing and starts the program; CARTELLA (by default
 #                            ~/CopiaFiles-disco) is the backup drive, mounted at /media/usb
 #   bash run.sh test         builds everything and runs the tests, with a new empty backup drive
+#                            and their folders in a new TMPDIR, both removed at the end
 # Runs as root: the backup drive is a bind mount in a private mount namespace (unshare -m).
 set -euo pipefail
 cd "$(dirname "$0")"
@@ -13,7 +14,10 @@ export MONO_IOMAP=all LANG=it_IT.UTF-8
 export LD_LIBRARY_PATH=$root/stubs/native/lib${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}
 export PATH=$root/stubs/xdg-open:$PATH
 if [ "${1:-}" = test ]; then
-    disco=$(mktemp -d /var/tmp/copiafiles-disco.XXXXXX)
+    export TMPDIR=$(mktemp -d /var/tmp/copiafiles-test.XXXXXX)
+    trap 'rm -rf "$TMPDIR"' EXIT
+    disco=$TMPDIR/disco
+    mkdir "$disco"
     cd tests/CopiaFiles.Tests/bin/Debug/net48
     cmd=(mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
          CopiaFiles.Tests.dll -parallel none -noshadow)

@@ -48,17 +48,17 @@ Public Class AggiornamentoTests
     Public Sub NewDirectoryRileggeLeCartelleDellaLista()
         SvuotaDisco()
         Dim Sorgente = NuovaCartella() & "/src"
-        Directory.CreateDirectory(Sorgente & "/sub")
+        Directory.CreateDirectory(Sorgente & "/sub/dentro")
         Directory.CreateDirectory(Sorgente & "/nuova")
         Dim Lista = Disco & "Backup_1/$ListBackup$/$$LisDir$$.list"
-        Scrivi(Lista, String.Join(vbCrLf, "-------- il 01/02/2024 10:00:00", Disco & "Backup_1\", Sorgente & "\", Sorgente & "/sub\", Sorgente & "/via\", ""))
+        Scrivi(Lista, String.Join(vbCrLf, "-------- il 01/02/2024 10:00:00", Disco & "Backup_1\", Sorgente & "\", Sorgente & "/sub\", Sorgente & "/sub/dentro\", Sorgente & "/via\", ""))
         Dim f = Avvia()
         Try
             Scegli(Nodo(f.TreeView2, Disco, Disco & "Backup_1"))
             Invoca(f, "NewDirectory", Lista)
             Dim Righe = File.ReadAllLines(Lista)
             Assert.Equal({"-------- il 01/02/2024 10:00:00", Disco & "Backup_1\"}, Righe.Take(2))
-            Assert.Equal({Sorgente & "/nuova\", Sorgente & "/sub\", Sorgente & "\"}, Righe.Skip(2).OrderBy(Function(l) l, StringComparer.Ordinal))
+            Assert.Equal({Sorgente & "/nuova\", Sorgente & "/sub/dentro\", Sorgente & "/sub\", Sorgente & "\"}, Righe.Skip(2).OrderBy(Function(l) l, StringComparer.Ordinal))
         Finally
             f.Dispose()
         End Try

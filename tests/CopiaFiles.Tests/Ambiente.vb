@@ -16,7 +16,7 @@ Friend Module Ambiente
     End Function
 
     Public Function NuovaCartella() As String
-        Dim Cartella As String = "/var/tmp/copiafiles-" & Guid.NewGuid().ToString("N")
+        Dim Cartella As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Cartella)
         Return Cartella
     End Function
