@@ -43,7 +43,9 @@ Public Class AvvioTests
             f.Close()
             Assert.Equal("Attenzione uscita: Vuoi chiudere il programma?", r.Messaggi.Single())
             Assert.False(f.IsDisposed)
+            f.ListBox1.Items.Add("/dati\")
             f.Chiudi.PerformClick()
+            Assert.StartsWith("Attenzione uscita: Il programma contiene un Backup in corso.", r.Messaggi.Last())
             Assert.True(f.IsDisposed)
         End Using
     End Sub
