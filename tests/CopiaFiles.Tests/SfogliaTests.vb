@@ -17,8 +17,10 @@ Public Class SfogliaTests
             Assert.Equal({"A", "b"}, n.Nodes.Cast(Of TreeNode).Select(Function(c) c.Text))
             Assert.Equal("Temp", n.Nodes(0).Nodes.Cast(Of TreeNode).Single().Text)
             Assert.Empty(n.Nodes(1).Nodes)
+            Dim Primo = n.Nodes(0)
             n.Collapse()
             n.Expand()
+            Assert.Same(Primo, n.Nodes(0))
             Assert.Equal(2, n.Nodes.Count)
 
             Scegli(n)
