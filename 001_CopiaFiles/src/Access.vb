@@ -1,5 +1,3 @@
-Imports Microsoft.Win32
-
 Public Class Access
 
     ''' <summary>
@@ -11,8 +9,8 @@ Public Class Access
             MsgBox("Inserire il codice del CD e la chiave di registrazione.", MsgBoxStyle.Exclamation, "Registrazione")
             Exit Sub
         End If
-        Registry.SetValue("HKEY_CURRENT_USER\SetMioCD", "ValCD", CodiceCD.Text)
-        Registry.SetValue("HKEY_CURRENT_USER\SetMioCD", "ValRIF", Chiave.Text)
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\SetMioCD", "ValCD", CodiceCD.Text)
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\SetMioCD", "ValRIF", Chiave.Text)
         Me.Close()
     End Sub
 

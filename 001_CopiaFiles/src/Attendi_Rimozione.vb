@@ -1,5 +1,3 @@
-Imports System.IO
-
 Public Class Attendi_Rimozione
 
     ''' <summary>
@@ -18,7 +16,7 @@ Public Class Attendi_Rimozione
     Private Sub Rimuovi()
         Me.Refresh()
         Try
-            Directory.Delete(PassaPath, True)
+            IO.Directory.Delete(PassaPath, True)
         Finally
             Me.Close()
         End Try

@@ -1,7 +1,6 @@
 ' Stand-in for the shell-namespace library ExplorDirFiles, which can't be had here: a small
 ' replacement with only the members that CopiaFiles calls. It reads folders and files through
 ' System.IO and asks IconSystem.GetIcon for the icon indices and the type name.
-Imports System.IO
 
 Public Class CShItem
     Implements IComparable

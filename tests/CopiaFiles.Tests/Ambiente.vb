@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-
 ''' <summary>
 ''' What the tests share: the main form started through My.Forms, the folders made for a test on
 ''' the system drive, the backup drive that "run.sh test" mounts at /media/usb, and the user's
