@@ -14,4 +14,14 @@ Public Class IconSystemTests
         Assert.NotEqual(Cartella, Documento)
         Assert.NotEqual(Documento, IconSystem.GetIcon.IndexTV("/"))
     End Sub
+
+    <Fact>
+    Public Sub ImageDaUnIconaPiccolaOGrande()
+        Dim Base = NuovaCartella()
+        Scrivi(Base & "/nota.txt", "x")
+        Using Piccola = IconSystem.GetIcon.Image(Base & "/nota.txt"), Grande = IconSystem.GetIcon.Image(Base, LargeIcon:=True)
+            Assert.Equal({16, 16}, {Piccola.Width, Piccola.Height})
+            Assert.Equal({32, 32}, {Grande.Width, Grande.Height})
+        End Using
+    End Sub
 End Class
