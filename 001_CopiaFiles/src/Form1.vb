@@ -555,11 +555,12 @@ BypassoCopia:
                 My.Application.DoEvents()
                 tn.Checked = nodeChecked
                 ' A child folder that no longer exists means the drive changed, and the form is
-                ' rebuilt.
+                ' rebuilt; Stop_Lista then ends the walk, as the Stop button does.
                 If Not Directory.Exists(Name) Then
                     Dim Drive As DriveInfo = My.Computer.FileSystem.GetDriveInfo(Name)
                     Dim Res As MsgBoxResult = MsgBox("Ci sono stati dei cambiamenti nel driver " & Drive.Name & " selezionato," & Chr(13) & " il programma a questo punto verrà aggiornato.", MsgBoxStyle.Critical, "Attenzione")
                     Aggiorna_stato()
+                    Stop_Lista.Checked = True
                 End If
                 ' Stop_Lista.Checked is the cancel flag set by the Stop button and menu item; the
                 ' DoEvents above lets that click be processed.
@@ -616,6 +617,10 @@ BypassoCopia:
             Stop_Lista.Enabled = False
             StopListaToolStripMenuItem.Enabled = False
             idx2 = ListBox1.Items.IndexOf(Name)
+            ' A directory already removed from the list is not subtracted twice.
+            If idx2 = -1 Then
+                Exit Sub
+            End If
             ListBox1.Items.RemoveAt(idx2)
             ' elimino dello spazio...
             If numByte > 0 Then
@@ -1781,7 +1786,8 @@ BypassoCopia:
             End If
             If nTreeview Is TreeView2 Then
                 AddDirectories2(nTreeview.Nodes.Insert(contadorcdrom, TipoDriver.Name, FName, iconIndex, iconIndex))
-                If TreeView2.Nodes.Count = 0 Then
+                ' Only the new drive is in the tree: it was empty before the insert.
+                If TreeView2.Nodes.Count = 1 Then
                     If contadorcdrom > 0 Then
                         TreeView2.SelectedNode = TreeView2.Nodes(contadorcdrom - 1)
                         TreeView2.Select()

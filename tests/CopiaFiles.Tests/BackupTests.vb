@@ -53,6 +53,34 @@ Public Class BackupTests
     End Sub
 
     <Fact>
+    Public Sub LaListaSiSvuotaTogliendoLeSpunteESiFermaSeUnaCartellaSparisce()
+        SvuotaDisco()
+        Dim Sorgente = NuovaCartella() & "/src"
+        Scrivi(Sorgente & "/a.txt", "aaa")
+        Scrivi(Sorgente & "/a/x.txt", "x")
+        Scrivi(Sorgente & "/b/y.txt", "yy")
+        Dim f = Avvia()
+        Using r As New Risposte()
+            Try
+                Scegli(f.TreeView2.Nodes(Disco))
+                Dim n = Nodo(f.TreeView1, "/", Sorgente)
+                Spunta(n)
+                Spunta(n.Nodes(Sorgente & "/a\"))
+                Spunta(n)
+                Assert.Empty(f.ListBox1.Items)
+                Assert.Contains(f.ListBox2.Items.Cast(Of String), Function(l) l.StartsWith("Dimensioni da copiare:") AndAlso l.EndsWith("(0 byte)"))
+
+                Directory.Delete(Sorgente & "/a", True)
+                Spunta(n)
+                Assert.StartsWith("Attenzione: Ci sono stati dei cambiamenti nel driver", r.Messaggi(0))
+                Assert.Empty(f.ListBox1.Items)
+            Finally
+                f.Dispose()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CreateDirNumeraDopoIBackupCompletiERimuoveQuelloInterrotto()
         SvuotaDisco()
         For Each n In {1, 3}
