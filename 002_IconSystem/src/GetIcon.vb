@@ -102,7 +102,6 @@ Public Class GetIcon
         ' With SYSICONINDEX set, the return value is the system image list handle, so IndexTV must
         ' run before SetTreeView or that sends IntPtr.Zero.
         ReturnValTV = Get_File_Info(PathName, 0, shfi, cbFileInfo, Flg)
-        DestroyIcon(CType(shfi.iIcon, IntPtr))
         DestroyIcon(shfi.hIcon)
         Return shfi.iIcon
     End Function
@@ -122,7 +121,6 @@ Public Class GetIcon
         End If
         Flg = CInt(IIf(IconOpen, SHGFI.SYSICONINDEX Or size Or SHGFI.OPENICON, SHGFI.SYSICONINDEX Or size))
         ReturnValLV = Get_File_Info(PathName, 0, shfi, cbFileInfo, Flg)
-        DestroyIcon(CType(shfi.iIcon, IntPtr))
         DestroyIcon(shfi.hIcon)
         Return shfi.iIcon
     End Function
