@@ -24,7 +24,7 @@ if [ "${1:-}" = test ]; then
 else
     disco=${1:-$HOME/CopiaFiles-disco}
     mkdir -p "$disco"
-    cd 001_CopiaFiles/src/bin/Debug/net48
+    cd CopiaFiles/bin/Debug/net48
     cmd=(mono CopiaFiles.exe)
 fi
 [ -n "${DISPLAY:-}" ] || cmd=(xvfb-run -a -s "-screen 0 1280x1024x24" "${cmd[@]}")
