@@ -853,7 +853,7 @@ BypassoCopia:
                     Veristr = DestOutp(i).IndexOf("Backup_")
                     If Veristr > -1 Then
                         PO = ParentNom
-                        ParentNom = ParentNom & "$ListBackup$\" & NamefileList
+                        ParentNom = ParentNom & Cartella_ListBackup & NamefileList
                         Exit For
                     End If
                 Next
@@ -970,7 +970,7 @@ BypassoCopia:
                     ParentNomBKL = ParentNomBKL & DestOutp(i) & "\"
                     Dim Veristr As String = DestOutp(i).IndexOf("Backup_")
                     If Veristr > -1 Then
-                        Dim PNa As String = ParentNomBKL & "$ListBackup$\" & NamefileList
+                        Dim PNa As String = ParentNomBKL & Cartella_ListBackup & NamefileList
                         PathDestinazioneBKL = ParentNomBKL
                         ParentNomBKL = PNa
                         Exit For
@@ -1088,7 +1088,7 @@ BypassoCopia:
             Exit Sub
         End If
         Dim ParentDest As String = ""
-        Dim ParentNomBKL As String = Destination & "$ListBackup$\" & NamefileList
+        Dim ParentNomBKL As String = Destination & Cartella_ListBackup & NamefileList
 
         ' A destination that already holds the list file, as after ImportLista, is reused as it
         ' is; otherwise a new Backup_N folder is created.
@@ -1103,7 +1103,7 @@ BypassoCopia:
 
         ' Lista_Files.txt is recreated on every run, so it holds only the log of the latest copy
         ' into this folder.
-        NewDirectory = ParentDest & "$ListBackup$\Lista_Files.txt"
+        NewDirectory = ParentDest & Cartella_ListBackup & Lista_Files
 
         ' creazione dell'intestazione
         Dim writer2 As IO.TextWriter = IO.File.CreateText(NewDirectory)
@@ -1261,7 +1261,7 @@ BypassoCopia:
     End Sub
 
     Private Sub SaveList(ByVal dPath As String)
-        Dim FlnameList As String = dPath & "$ListBackup$\" & "$$LisDir$$.list"
+        Dim FlnameList As String = dPath & Cartella_ListBackup & NamefileList
         If File.Exists(FlnameList) Then Exit Sub
 
         ' creo il file .list e l'inserimento delle righe.
@@ -1373,7 +1373,7 @@ BypassoCopia:
                 durStr = durStr & Parnadrn(i) & "\"
                 DatoBac = Parnadrn(i).IndexOf("Backup_")
                 If DatoBac > -1 Then
-                    Dim PNa As String = durStr & "$ListBackup$\" & NamefileList
+                    Dim PNa As String = durStr & Cartella_ListBackup & NamefileList
                     durStr = PNa
                     Exit For
                 End If
@@ -1555,7 +1555,7 @@ BypassoCopia:
                 ParentNom = ParentNom & DestOutp(i) & "\"
                 Veristr = DestOutp(i).IndexOf("Backup_")
                 If Veristr > -1 Then
-                    ParentNom = ParentNom & "$ListBackup$\" & "Lista_Files.txt"
+                    ParentNom = ParentNom & Cartella_ListBackup & Lista_Files
                     Exit For
                 End If
             Next
@@ -1638,7 +1638,7 @@ BypassoCopia:
         For Each dRep In PathDirReplaceBackup
             If dRep Is Nothing Then Continue For
 
-            If File.Exists(dRep & "\" & "$ListBackup$\" & NamefileList) Then
+            If File.Exists(dRep & "\" & Cartella_ListBackup & NamefileList) Then
                 dirStr = Path.GetFileName(dRep)
                 If dirStr = "Backup_" & nDir.ToString Then
                     nDir = nDir + 1
