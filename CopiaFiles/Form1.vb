@@ -247,9 +247,7 @@ DEMO_VERS:
             Exit Sub
         End If
 
-        Dim contador As New ArrayList
-
-        contador = cs2.GetDirectories(True)
+        Dim contador As ArrayList = cs2.GetDirectories(True)
         If contador.Count > 0 Then
 
             contador.Sort()
@@ -306,9 +304,7 @@ DEMO_VERS:
             Exit Sub
         End If
 
-        Dim contador As New ArrayList
-
-        contador = cs2.GetDirectories(True)
+        Dim contador As ArrayList = cs2.GetDirectories(True)
         If contador.Count > 0 Then
 
             contador.Sort()
@@ -558,7 +554,7 @@ BypassoCopia:
                 ' rebuilt; Stop_Lista then ends the walk, as the Stop button does.
                 If Not Directory.Exists(Name) Then
                     Dim Drive As DriveInfo = My.Computer.FileSystem.GetDriveInfo(Name)
-                    Dim Res As MsgBoxResult = MsgBox("Ci sono stati dei cambiamenti nel driver " & Drive.Name & " selezionato," & Chr(13) & " il programma a questo punto verrà aggiornato.", MsgBoxStyle.Critical, "Attenzione")
+                    MsgBox("Ci sono stati dei cambiamenti nel driver " & Drive.Name & " selezionato," & Chr(13) & " il programma a questo punto verrà aggiornato.", MsgBoxStyle.Critical, "Attenzione")
                     Aggiorna_stato()
                     Stop_Lista.Checked = True
                 End If
@@ -715,7 +711,7 @@ BypassoCopia:
 
                 ' This line uses cdrive from the last destination selection; it is read again just
                 ' below for the remaining space.
-                LeggendaMatrice(2) = "Spazio disponibile destinazione:----------  " & FormatNumber(CStr(cdrive.TotalFreeSpace / 1024 ^ 3), 2) & " GB     (" & FormatNumber(CStr(cdrive.TotalFreeSpace / 1024 ^ 2), 3) & " MB)     (" & FormatNumber(cdrive.TotalFreeSpace, 0) & " byte)"
+                LeggendaMatrice(2) = "Spazio disponibile destinazione:----------  " & FormatNumber(cdrive.TotalFreeSpace / 1024 ^ 3, 2) & " GB     (" & FormatNumber(cdrive.TotalFreeSpace / 1024 ^ 2, 3) & " MB)     (" & FormatNumber(cdrive.TotalFreeSpace, 0) & " byte)"
                 LeggendaMatrice(3) = "Dimensioni da copiare:------------------------  " & FormatNumber(numByte / 1024 ^ 3, 2) & " GB     (" & FormatNumber(numByte / 1024 ^ 2, 3) & " MB)     (" & FormatNumber(numByte, 0) & " byte)"
                 Dim Spaziorimasto As Long
                 cdrive = My.Computer.FileSystem.GetDriveInfo(PathDestinazione)
@@ -805,7 +801,7 @@ BypassoCopia:
         Dim Drive As DriveInfo = My.Computer.FileSystem.GetDriveInfo(Nodo.Name)
         Dim SNodo As TreeNode
         If Not Drive.IsReady Then
-            Dim Res As MsgBoxResult = MsgBox("Attenzione la periferica selezionata " & "''" & Drive.Name & "'' " & "non è pronta." & Chr(13) & "Ritentare.", MsgBoxStyle.Critical, "Periferica non pronta")
+            MsgBox("Attenzione la periferica selezionata " & "''" & Drive.Name & "'' " & "non è pronta." & Chr(13) & "Ritentare.", MsgBoxStyle.Critical, "Periferica non pronta")
             If TreeView1 Is TreeViewN Then
                 Label4.Text = "Sorgente:  " & Nodo.Name
                 Nodo.Checked = False
@@ -843,11 +839,10 @@ BypassoCopia:
         Else
             ListBox1.Items.Clear()
             Dim ParentNom As String = ""
-            Dim Veristr As String
+            Dim Veristr As Integer
 
             If PathDestinazione.Length > 3 Then
-                Dim DestS As String = PathDestinazione
-                Dim DestOutp() As String = DestS.Split("\")
+                Dim DestOutp() As String = PathDestinazione.Split("\")
                 For i As Integer = 0 To DestOutp.Count - 2
                     ParentNom = ParentNom & DestOutp(i) & "\"
                     Veristr = DestOutp(i).IndexOf("Backup_")
@@ -932,17 +927,12 @@ BypassoCopia:
 
             ' effettuo la ricerca del nome della directory che ha il backup.
             Dim ParentNom As String = ""
-            Dim Dirnamebkp As String = ""
             If PathDestinazione.Length > 3 Then
-                Dim DestS As String = PathDestinazione
-                Dim DestOutp() As String = DestS.Split("\")
+                Dim DestOutp() As String = PathDestinazione.Split("\")
                 For i As Integer = 0 To DestOutp.Count - 2
                     ParentNom = ParentNom & DestOutp(i) & "\"
-                    Dim Veristr As String = DestOutp(i).IndexOf("Backup_")
+                    Dim Veristr As Integer = DestOutp(i).IndexOf("Backup_")
                     If Veristr > -1 Then
-                        Dim PNa As String = ParentNom
-                        Dirnamebkp = ParentNom
-                        ParentNom = PNa
                         Exit For
                     End If
                 Next
@@ -960,19 +950,17 @@ BypassoCopia:
             ListBox2.Items.Clear()
             Array.Clear(LeggendaMatrice, 0, 6)
             cdrive = My.Computer.FileSystem.GetDriveInfo(PathDestinazione)
-            LeggendaMatrice(2) = "Spazio disponibile destinazione:----------  " & FormatNumber(CStr(cdrive.TotalFreeSpace / 1024 ^ 3), 2) & " GB     (" & FormatNumber(CStr(cdrive.TotalFreeSpace / 1024 ^ 2), 3) & " MB)     (" & FormatNumber(cdrive.TotalFreeSpace, 0) & " byte)"
+            LeggendaMatrice(2) = "Spazio disponibile destinazione:----------  " & FormatNumber(cdrive.TotalFreeSpace / 1024 ^ 3, 2) & " GB     (" & FormatNumber(cdrive.TotalFreeSpace / 1024 ^ 2, 3) & " MB)     (" & FormatNumber(cdrive.TotalFreeSpace, 0) & " byte)"
             Dim PathDestinazioneBKL As String = ""
             Dim ParentNomBKL As String = ""
             If PathDestinazione.Length > 3 Then
-                Dim DestS As String = PathDestinazione
-                Dim DestOutp() As String = DestS.Split("\")
+                Dim DestOutp() As String = PathDestinazione.Split("\")
                 For i As Integer = 0 To DestOutp.Count - 2
                     ParentNomBKL = ParentNomBKL & DestOutp(i) & "\"
-                    Dim Veristr As String = DestOutp(i).IndexOf("Backup_")
+                    Dim Veristr As Integer = DestOutp(i).IndexOf("Backup_")
                     If Veristr > -1 Then
-                        Dim PNa As String = ParentNomBKL & Cartella_ListBackup & NamefileList
                         PathDestinazioneBKL = ParentNomBKL
-                        ParentNomBKL = PNa
+                        ParentNomBKL = ParentNomBKL & Cartella_ListBackup & NamefileList
                         Exit For
                     End If
                 Next
@@ -988,8 +976,7 @@ BypassoCopia:
                 TreeView1.Enabled = False
                 LeggendaMatrice(1) = "Destinazione selezionata:--------------------  " & PathDestinazioneBKL & "   SOLO PER AGGIORNAMENTO  "
                 Dim Stristr As String() = PathDestinazione.Split("\")
-                Dim Ststr As String = Stristr(0) & "\" & Stristr(1) & "\"
-                PathDestinazione = Ststr
+                PathDestinazione = Stristr(0) & "\" & Stristr(1) & "\"
             Else
                 Importa_Lista.Enabled = False
                 Visua_Lista.Enabled = False
@@ -1363,18 +1350,15 @@ BypassoCopia:
         Menu1.Enabled = False
         ProgressBar1.Value = 0
         ProgressBar2.Value = 0
-        Dim Strcmp As String = ""
         Dim durStr As String = ""
-        Dim DatoBac As String = ""
+        Dim DatoBac As Integer
         If PatchDirBackup_n.Length > 3 Then
-            Dim NomeParent As String = PatchDirBackup_n
-            Dim Parnadrn() As String = NomeParent.Split("\")
+            Dim Parnadrn() As String = PatchDirBackup_n.Split("\")
             For i As Integer = 0 To Parnadrn.Count - 2
                 durStr = durStr & Parnadrn(i) & "\"
                 DatoBac = Parnadrn(i).IndexOf("Backup_")
                 If DatoBac > -1 Then
-                    Dim PNa As String = durStr & Cartella_ListBackup & NamefileList
-                    durStr = PNa
+                    durStr = durStr & Cartella_ListBackup & NamefileList
                     Exit For
                 End If
             Next
@@ -1382,7 +1366,6 @@ BypassoCopia:
             durStr = PatchDirBackup_n
         End If
 
-        Dim totalFileLengthNR As Long = 0       'Dimensione totale file nuovi o modificati
         Dim TotalFilesCopy As Long = 0          'Numero totale files da copiare.
         Dim totalFileLength As Long = 0         'Dimensione totale file di nuovo o modificati da copiare
         Dim CambDataPath As String = ""
@@ -1461,7 +1444,7 @@ BypassoCopia:
 
             LeggendaMatrice(1) = "Destinazione selezionata:--------------------  " & PathDestinazione
             cdrive = My.Computer.FileSystem.GetDriveInfo(PathDestinazione)
-            LeggendaMatrice(2) = "Spazio disponibile destinazione:----------  " & FormatNumber(CStr(cdrive.TotalFreeSpace / 1024 ^ 3), 2) & " GB     (" & FormatNumber(CStr(cdrive.TotalFreeSpace / 1024 ^ 2), 3) & " MB)     (" & FormatNumber(cdrive.TotalFreeSpace, 0) & " byte)"
+            LeggendaMatrice(2) = "Spazio disponibile destinazione:----------  " & FormatNumber(cdrive.TotalFreeSpace / 1024 ^ 3, 2) & " GB     (" & FormatNumber(cdrive.TotalFreeSpace / 1024 ^ 2, 3) & " MB)     (" & FormatNumber(cdrive.TotalFreeSpace, 0) & " byte)"
             Dim Spaziorimasto As Long
             Spaziorimasto = cdrive.TotalFreeSpace - totalFileLength
             LeggendaMatrice(4) = "Spazio rimanente destinazione:-----------  " & FormatNumber(Spaziorimasto / 1024 ^ 3, 2) & " GB     (" & FormatNumber(Spaziorimasto / 1024 ^ 2, 3) & " MB)     (" & FormatNumber(Spaziorimasto, 0) & " byte)"
@@ -1547,10 +1530,9 @@ BypassoCopia:
     Private Sub VisuaLista()
 
         Dim ParentNom As String = ""
-        Dim Veristr As String
+        Dim Veristr As Integer
         If PatchDirBackup_n.Length > 3 Then
-            Dim DestS As String = PatchDirBackup_n
-            Dim DestOutp() As String = DestS.Split("\")
+            Dim DestOutp() As String = PatchDirBackup_n.Split("\")
             For i As Integer = 0 To DestOutp.Count - 2
                 ParentNom = ParentNom & DestOutp(i) & "\"
                 Veristr = DestOutp(i).IndexOf("Backup_")
@@ -1612,8 +1594,6 @@ BypassoCopia:
         Dim nDir As Integer = 1
         Dim Dirs As Array = Directory.GetDirectories(PercorsoDestinazione)
 
-        Dim j As Integer = 0
-        Dim percNomedir As String = ""
         Dim Posind As Integer = 0
         Dim dRep As String
         Dim PathDirReplaceBackup(Dirs.Length - 1) As String     'dichiaro quante sono le directory di backup prodotte
@@ -1876,7 +1856,7 @@ BypassoCopia:
             ' The "nothing to copy" message in ListBox1 is not a pending backup, so it gets the
             ' plain exit prompt.
             If ListBox1.Items(0) = "Il controllo è stato eseguito nessun file nuovo o modificato da copiare." Then GoTo Passclr
-            Dim A As String = MsgBox("Il programma contiene un Backup in corso." & Chr(13) & "Sicuri di voler uscire?", MsgBoxStyle.YesNo + MsgBoxStyle.Information, "Attenzione uscita")
+            Dim A As MsgBoxResult = MsgBox("Il programma contiene un Backup in corso." & Chr(13) & "Sicuri di voler uscire?", MsgBoxStyle.YesNo + MsgBoxStyle.Information, "Attenzione uscita")
             Select Case A
                 Case MsgBoxResult.No
                     e.Cancel = True
@@ -1885,7 +1865,7 @@ BypassoCopia:
             End Select
         Else
 Passclr:
-            Dim A As String = MsgBox("Vuoi chiudere il programma?", MsgBoxStyle.YesNo + MsgBoxStyle.Information, "Attenzione uscita")
+            Dim A As MsgBoxResult = MsgBox("Vuoi chiudere il programma?", MsgBoxStyle.YesNo + MsgBoxStyle.Information, "Attenzione uscita")
             Select Case A
                 Case MsgBoxResult.No
                     e.Cancel = True
