@@ -23,7 +23,7 @@ Public Class Form1
     Dim MessageSound As New SoundPlayer
     Dim IndiceFile As Integer = 0
     Dim EstensioneFile As String = ""
-    Dim PatchDirBackup_n As String = ""
+    Dim PathDirBackup_n As String = ""
     Const Cartella_ListBackup = "$ListBackup$\"
     Const Lista_Files = "Lista_Files.txt"
     Const NamefileList = "$$LisDir$$.list"
@@ -69,7 +69,7 @@ Public Class Form1
     Const DBT_DEVICEREMOVECOMPLETE As Integer = 32772
     Const DBT_DEVTYP_VOLUME As Integer = 2
 
-    Dim AA As Boolean = False
+    Dim PerifericaArrivata As Boolean = False
 
     '----------------------- CHIUSURA del CD-ROM -------------------
     Public Declare Ansi Function OpenClosedCDROM Lib "winmm.dll" Alias "mciSendStringA" (ByVal command As String, ByVal buffer As String, _
@@ -247,12 +247,12 @@ DEMO_VERS:
             Exit Sub
         End If
 
-        Dim contador As ArrayList = cs2.GetDirectories(True)
-        If contador.Count > 0 Then
+        Dim SottoCartelle As ArrayList = cs2.GetDirectories(True)
+        If SottoCartelle.Count > 0 Then
 
-            contador.Sort()
+            SottoCartelle.Sort()
 
-            For Each cs As CShItem In contador
+            For Each cs As CShItem In SottoCartelle
                 Try
                     ' System items and the $ListBackup$ folder of each backup are not shown, so
                     ' they cannot be picked as a source.
@@ -273,7 +273,7 @@ DEMO_VERS:
                 Catch
                 End Try
             Next
-            If contador.Count > 0 Then
+            If SottoCartelle.Count > 0 Then
                 ReDim Preserve LastNode1(Count1)
                 If Not tn.LastNode Is Nothing Then
                     LastNode1(Count1) = tn.LastNode.FullPath
@@ -304,12 +304,12 @@ DEMO_VERS:
             Exit Sub
         End If
 
-        Dim contador As ArrayList = cs2.GetDirectories(True)
-        If contador.Count > 0 Then
+        Dim SottoCartelle As ArrayList = cs2.GetDirectories(True)
+        If SottoCartelle.Count > 0 Then
 
-            contador.Sort()
+            SottoCartelle.Sort()
 
-            For Each cs As CShItem In contador
+            For Each cs As CShItem In SottoCartelle
                 Try
                     If cs.IsSystem OrElse cs.DisplayName = "$ListBackup$" Then
                         Continue For
@@ -328,7 +328,7 @@ DEMO_VERS:
                 Catch
                 End Try
             Next
-            If contador.Count > 0 Then
+            If SottoCartelle.Count > 0 Then
                 ReDim Preserve LastNode2(Count2)
                 If Not tn.LastNode Is Nothing Then
                     LastNode2(Count2) = tn.LastNode.FullPath
@@ -675,10 +675,10 @@ BypassoCopia:
             TreeView1.Enabled = False
             ' Compares the drive roots, e.g. "E:\" against "E:\", so a source on the same drive as
             ' the destination is rejected.
-            Dim Vericronodecop As String = My.Computer.FileSystem.GetDriveInfo(PathDestinazione).Name
-            Dim Verisronodecop As String = My.Computer.FileSystem.GetDriveInfo(Name).Name
-            If Vericronodecop = Verisronodecop Then
-                MsgBox("La destinazione [" & Vericronodecop & "], coincide con quello della sorgente: [" & Verisronodecop & "]." & Chr(13) & "Impossibile copiare.", MsgBoxStyle.Critical, "Attenzione per la Copia")
+            Dim DriveDestinazione As String = My.Computer.FileSystem.GetDriveInfo(PathDestinazione).Name
+            Dim DriveSorgente As String = My.Computer.FileSystem.GetDriveInfo(Name).Name
+            If DriveDestinazione = DriveSorgente Then
+                MsgBox("La destinazione [" & DriveDestinazione & "], coincide con quello della sorgente: [" & DriveSorgente & "]." & Chr(13) & "Impossibile copiare.", MsgBoxStyle.Critical, "Attenzione per la Copia")
                 If e.Node.Checked = True Then
                     e.Node.Checked = False
                 End If
@@ -839,14 +839,14 @@ BypassoCopia:
         Else
             ListBox1.Items.Clear()
             Dim ParentNom As String = ""
-            Dim Veristr As Integer
+            Dim PosBackup As Integer
 
             If PathDestinazione.Length > 3 Then
                 Dim DestOutp() As String = PathDestinazione.Split("\")
                 For i As Integer = 0 To DestOutp.Count - 2
                     ParentNom = ParentNom & DestOutp(i) & "\"
-                    Veristr = DestOutp(i).IndexOf("Backup_")
-                    If Veristr > -1 Then
+                    PosBackup = DestOutp(i).IndexOf("Backup_")
+                    If PosBackup > -1 Then
                         PO = ParentNom
                         ParentNom = ParentNom & Cartella_ListBackup & NamefileList
                         Exit For
@@ -870,14 +870,14 @@ BypassoCopia:
                 ' The first two lines are the date and the backup folder written by SaveList. Only
                 ' later lines holding a rooted path are loaded as sources.
                 Dim Data As String = reader.ReadLine    'Data
-                Dim PradrDest As String = reader.ReadLine   'Padre
-                Dim Parnadrn() As String = PradrDest.Split("\")
+                Dim PadreDest As String = reader.ReadLine   'Padre
+                Dim PartiPadre() As String = PadreDest.Split("\")
                 Dim DatoBac As String = ""
                 ' recuperiamo l'informazione creata da CreaDir.
-                For i As Integer = 0 To Parnadrn.Count - 2
-                    DatoBac = Parnadrn(i).IndexOf("Backup_")
+                For i As Integer = 0 To PartiPadre.Count - 2
+                    DatoBac = PartiPadre(i).IndexOf("Backup_")
                     If DatoBac > -1 Then
-                        DatoBac = Parnadrn(i)
+                        DatoBac = PartiPadre(i)
                     End If
                 Next
 
@@ -931,8 +931,8 @@ BypassoCopia:
                 Dim DestOutp() As String = PathDestinazione.Split("\")
                 For i As Integer = 0 To DestOutp.Count - 2
                     ParentNom = ParentNom & DestOutp(i) & "\"
-                    Dim Veristr As Integer = DestOutp(i).IndexOf("Backup_")
-                    If Veristr > -1 Then
+                    Dim PosBackup As Integer = DestOutp(i).IndexOf("Backup_")
+                    If PosBackup > -1 Then
                         Exit For
                     End If
                 Next
@@ -941,7 +941,7 @@ BypassoCopia:
             End If
 
             ' MODIFICA 26/4/2009
-            PatchDirBackup_n = ParentNom
+            PathDirBackup_n = ParentNom
 
             VisuaPathSorgent()
 
@@ -957,8 +957,8 @@ BypassoCopia:
                 Dim DestOutp() As String = PathDestinazione.Split("\")
                 For i As Integer = 0 To DestOutp.Count - 2
                     ParentNomBKL = ParentNomBKL & DestOutp(i) & "\"
-                    Dim Veristr As Integer = DestOutp(i).IndexOf("Backup_")
-                    If Veristr > -1 Then
+                    Dim PosBackup As Integer = DestOutp(i).IndexOf("Backup_")
+                    If PosBackup > -1 Then
                         PathDestinazioneBKL = ParentNomBKL
                         ParentNomBKL = ParentNomBKL & Cartella_ListBackup & NamefileList
                         Exit For
@@ -975,8 +975,8 @@ BypassoCopia:
                 VisualizzaListaToolStripMenuItem1.Enabled = True
                 TreeView1.Enabled = False
                 LeggendaMatrice(1) = "Destinazione selezionata:--------------------  " & PathDestinazioneBKL & "   SOLO PER AGGIORNAMENTO  "
-                Dim Stristr As String() = PathDestinazione.Split("\")
-                PathDestinazione = Stristr(0) & "\" & Stristr(1) & "\"
+                Dim DestOutp As String() = PathDestinazione.Split("\")
+                PathDestinazione = DestOutp(0) & "\" & DestOutp(1) & "\"
             Else
                 Importa_Lista.Enabled = False
                 Visua_Lista.Enabled = False
@@ -1031,7 +1031,7 @@ BypassoCopia:
 
     Private Sub BackupFiles(ByVal SorgenteArray As Windows.Forms.ListBox, ByVal Destination As String)
         Dim Tempo As String
-        Dim NewDirectory As String
+        Dim PathListaFiles As String
 
         ' CaricaInfo enables Importa_Lista only when the selected destination already holds a list
         ' file. Such a destination is for updates only, so a new backup there is refused.
@@ -1090,10 +1090,10 @@ BypassoCopia:
 
         ' Lista_Files.txt is recreated on every run, so it holds only the log of the latest copy
         ' into this folder.
-        NewDirectory = ParentDest & Cartella_ListBackup & Lista_Files
+        PathListaFiles = ParentDest & Cartella_ListBackup & Lista_Files
 
         ' creazione dell'intestazione
-        Dim writer2 As IO.TextWriter = IO.File.CreateText(NewDirectory)
+        Dim writer2 As IO.TextWriter = IO.File.CreateText(PathListaFiles)
         writer2.WriteLine()
         writer2.WriteLine("Elenco lista files del " & Date.Now)
         writer2.WriteLine("//////////////////////////////////////////////////////////")
@@ -1267,7 +1267,7 @@ BypassoCopia:
 
     ''' <summary>
     ''' Collects directory paths in DirectList across calls. A line containing the "-------- il "
-    ''' marker is stored first. On the next call PatchDirBackup_n is stored instead of the argument.
+    ''' marker is stored first. On the next call PathDirBackup_n is stored instead of the argument.
     ''' Later calls add the path if it is absent, then every subfolder recursively, each with a
     ''' trailing backslash. Once more than one entry exists, paths that do not exist are ignored.
     ''' </summary>
@@ -1283,7 +1283,7 @@ BypassoCopia:
         End If
         If DirectoryCount = 1 Then
             ReDim Preserve DirectList(DirectoryCount)
-            DirectList(DirectoryCount) = PatchDirBackup_n
+            DirectList(DirectoryCount) = PathDirBackup_n
             DirectoryCount = DirectoryCount + 1
         Else
             Dim Caric As Integer = Array.IndexOf(DirectList, Path)
@@ -1350,20 +1350,20 @@ BypassoCopia:
         Menu1.Enabled = False
         ProgressBar1.Value = 0
         ProgressBar2.Value = 0
-        Dim durStr As String = ""
-        Dim DatoBac As Integer
-        If PatchDirBackup_n.Length > 3 Then
-            Dim Parnadrn() As String = PatchDirBackup_n.Split("\")
-            For i As Integer = 0 To Parnadrn.Count - 2
-                durStr = durStr & Parnadrn(i) & "\"
-                DatoBac = Parnadrn(i).IndexOf("Backup_")
-                If DatoBac > -1 Then
-                    durStr = durStr & Cartella_ListBackup & NamefileList
+        Dim FileLista As String = ""
+        Dim PosBackup As Integer
+        If PathDirBackup_n.Length > 3 Then
+            Dim DestOutp() As String = PathDirBackup_n.Split("\")
+            For i As Integer = 0 To DestOutp.Count - 2
+                FileLista = FileLista & DestOutp(i) & "\"
+                PosBackup = DestOutp(i).IndexOf("Backup_")
+                If PosBackup > -1 Then
+                    FileLista = FileLista & Cartella_ListBackup & NamefileList
                     Exit For
                 End If
             Next
         Else
-            durStr = PatchDirBackup_n
+            FileLista = PathDirBackup_n
         End If
 
         Dim TotalFilesCopy As Long = 0          'Numero totale files da copiare.
@@ -1371,7 +1371,7 @@ BypassoCopia:
         Dim CambDataPath As String = ""
         ListBox1.Items.Clear()
         Dim StrLine As String = ""
-        If File.Exists(durStr) Then
+        If File.Exists(FileLista) Then
 
             TreeView1.Enabled = False
             TreeView2.Enabled = False
@@ -1381,12 +1381,12 @@ BypassoCopia:
             ToolStripProgressBar1.Style = ProgressBarStyle.Marquee
             LeggendaMatrice(3) = "Attendere caricamento della lista................."
             VisuaLeggenda()
-            NewDirectory(durStr)
+            NewDirectory(FileLista)
 
-            If File.Exists(durStr) Then
+            If File.Exists(FileLista) Then
 
                 ' Leggiamo il file di testo.
-                Dim reader As IO.TextReader = IO.File.OpenText(durStr)
+                Dim reader As IO.TextReader = IO.File.OpenText(FileLista)
                 Dim Data As String = reader.ReadLine    'Data
                 PathDestinazione = reader.ReadLine   'Padre
 
@@ -1451,7 +1451,7 @@ BypassoCopia:
             LeggendaMatrice(3) = "Dimensioni da copiare:------------------------  " & FormatNumber(numByte / 1024 ^ 3, 2) & " GB     (" & FormatNumber(numByte / 1024 ^ 2, 3) & " MB)     (" & FormatNumber(numByte, 0) & " byte)"
             LeggendaMatrice(5) = "File da copiare:------------------------------------  " & TotalFilesCopy.ToString
             VisuaLeggenda()
-            If File.Exists(durStr) Then
+            If File.Exists(FileLista) Then
                 If TotalFilesCopy = 0 Then
                     ListBox1.Items.Add("Il controllo è stato eseguito nessun file nuovo o modificato da copiare.")
                     ListBox1.Items.Add("Aggiornare lo stato del programma")
@@ -1530,19 +1530,19 @@ BypassoCopia:
     Private Sub VisuaLista()
 
         Dim ParentNom As String = ""
-        Dim Veristr As Integer
-        If PatchDirBackup_n.Length > 3 Then
-            Dim DestOutp() As String = PatchDirBackup_n.Split("\")
+        Dim PosBackup As Integer
+        If PathDirBackup_n.Length > 3 Then
+            Dim DestOutp() As String = PathDirBackup_n.Split("\")
             For i As Integer = 0 To DestOutp.Count - 2
                 ParentNom = ParentNom & DestOutp(i) & "\"
-                Veristr = DestOutp(i).IndexOf("Backup_")
-                If Veristr > -1 Then
+                PosBackup = DestOutp(i).IndexOf("Backup_")
+                If PosBackup > -1 Then
                     ParentNom = ParentNom & Cartella_ListBackup & Lista_Files
                     Exit For
                 End If
             Next
         Else
-            ParentNom = PatchDirBackup_n
+            ParentNom = PathDirBackup_n
         End If
 
         If File.Exists(ParentNom) Then
@@ -1674,9 +1674,9 @@ BypassoCopia:
                     Dbh = CType(Marshal.PtrToStructure(m.LParam, GetType(DEV_BROADCAST_HDR)), DEV_BROADCAST_HDR)
                     If Dbh.dbch_devicetype = DBT_DEVTYP_VOLUME Then
                         Dbv = CType(Marshal.PtrToStructure(m.LParam, GetType(DEV_BROADCAST_VOLUME)), DEV_BROADCAST_VOLUME)
-                        ' AA tells AutoLoadDriver whether the event is an arrival (True) or a
-                        ' removal (False), so it must be set before the two calls.
-                        AA = True
+                        ' PerifericaArrivata tells AutoLoadDriver whether the event is an arrival
+                        ' (True) or a removal (False), so it must be set before the two calls.
+                        PerifericaArrivata = True
                         drive = My.Computer.FileSystem.GetDriveInfo(FirstDriveFromMask(Dbv.dbcv_unitmask))
                         AutoLoadDriver(drive, TreeView1)
                         AutoLoadDriver(drive, TreeView2)
@@ -1687,7 +1687,7 @@ BypassoCopia:
                     Dbh = CType(Marshal.PtrToStructure(m.LParam, GetType(DEV_BROADCAST_HDR)), DEV_BROADCAST_HDR)
                     If Dbh.dbch_devicetype = DBT_DEVTYP_VOLUME Then
                         Dbv = CType(Marshal.PtrToStructure(m.LParam, GetType(DEV_BROADCAST_VOLUME)), DEV_BROADCAST_VOLUME)
-                        AA = False
+                        PerifericaArrivata = False
                         drive = My.Computer.FileSystem.GetDriveInfo(FirstDriveFromMask(Dbv.dbcv_unitmask))
                         AutoLoadDriver(drive, TreeView1)
                         AutoLoadDriver(drive, TreeView2)
@@ -1720,12 +1720,11 @@ BypassoCopia:
     ''' </summary>
     Private Sub AutoLoadDriver(ByVal TipoDriver As IO.DriveInfo, ByVal nTreeview As Windows.Forms.TreeView)
 
-        Dim contadorcdrom As Integer = 0
+        Dim PosizioneNodo As Integer = 0
         Dim cdromPath As String = ""
-        Dim dirStr As String = ""
 
         ' verifica se c'è o no un cd-rom.
-        If AA Then
+        If PerifericaArrivata Then
             If nTreeview Is TreeView1 Then
                 If nTreeview.Nodes.ContainsKey(TipoDriver.Name) Then
                     ' controllo se caricato o no il CDROM
@@ -1744,17 +1743,17 @@ BypassoCopia:
                             AttendiPerSecondi(5)
                         End If
                     End If
-                    contadorcdrom = nTreeview.Nodes.IndexOfKey(TipoDriver.Name)
+                    PosizioneNodo = nTreeview.Nodes.IndexOfKey(TipoDriver.Name)
                     nTreeview.Nodes.RemoveByKey(TipoDriver.Name)
                 Else
                     ' il driver non è presente, viene aggiunto in fondo
-                    contadorcdrom = nTreeview.Nodes.Count + 1
+                    PosizioneNodo = nTreeview.Nodes.Count + 1
                 End If
             Else
                 If TipoDriver.DriveType = IO.DriveType.CDRom Then
                     Exit Sub
                 End If
-                contadorcdrom = nTreeview.Nodes.Count + 1
+                PosizioneNodo = nTreeview.Nodes.Count + 1
             End If
             ' Resetting the caches lets AddDirectories fill the re-added node.
             InizializzaMatriciLastNode()
@@ -1762,14 +1761,14 @@ BypassoCopia:
             Dim iconIndex As Integer = IconSystem.GetIcon.IndexIcon
             Dim FName As String = IconSystem.GetIcon.FileName
             If nTreeview Is TreeView1 Then
-                AddDirectories1(nTreeview.Nodes.Insert(contadorcdrom, TipoDriver.Name, FName, iconIndex, iconIndex))
+                AddDirectories1(nTreeview.Nodes.Insert(PosizioneNodo, TipoDriver.Name, FName, iconIndex, iconIndex))
             End If
             If nTreeview Is TreeView2 Then
-                AddDirectories2(nTreeview.Nodes.Insert(contadorcdrom, TipoDriver.Name, FName, iconIndex, iconIndex))
+                AddDirectories2(nTreeview.Nodes.Insert(PosizioneNodo, TipoDriver.Name, FName, iconIndex, iconIndex))
                 ' Only the new drive is in the tree: it was empty before the insert.
                 If TreeView2.Nodes.Count = 1 Then
-                    If contadorcdrom > 0 Then
-                        TreeView2.SelectedNode = TreeView2.Nodes(contadorcdrom - 1)
+                    If PosizioneNodo > 0 Then
+                        TreeView2.SelectedNode = TreeView2.Nodes(PosizioneNodo - 1)
                         TreeView2.Select()
                     End If
                 End If
@@ -1778,7 +1777,7 @@ BypassoCopia:
         ' On removal, a CD node in TreeView1 stays where it is and is redrawn after a 5-second
         ' wait; other drives are removed. The views are cleared only if the removed drive is the
         ' one last recorded in NodoSelect.
-        If Not AA Then
+        If Not PerifericaArrivata Then
             If nTreeview Is TreeView1 Then
                 If TipoDriver.DriveType = IO.DriveType.CDRom Then
                     If NodoSelect = TipoDriver.Name Then
@@ -1788,9 +1787,9 @@ BypassoCopia:
                     IconSystem.GetIcon.IconHI(TipoDriver.Name, False, False)
                     Dim iconIndex As Integer = IconSystem.GetIcon.IndexIcon
                     Dim FName As String = IconSystem.GetIcon.FileName
-                    contadorcdrom = nTreeview.Nodes.IndexOfKey(TipoDriver.Name)
+                    PosizioneNodo = nTreeview.Nodes.IndexOfKey(TipoDriver.Name)
                     nTreeview.Nodes.RemoveByKey(TipoDriver.Name)
-                    nTreeview.Nodes.Insert(contadorcdrom, TipoDriver.Name, FName, iconIndex, iconIndex)
+                    nTreeview.Nodes.Insert(PosizioneNodo, TipoDriver.Name, FName, iconIndex, iconIndex)
                 Else
                     If NodoSelect = TipoDriver.Name Then
                         ListView1.Items.Clear()
@@ -1806,7 +1805,7 @@ BypassoCopia:
                 If NodoSelect = TipoDriver.Name Then
                     ListBox2.Items.Clear()
                 End If
-                contadorcdrom = nTreeview.Nodes.IndexOfKey(TipoDriver.Name)
+                PosizioneNodo = nTreeview.Nodes.IndexOfKey(TipoDriver.Name)
                 nTreeview.Nodes.RemoveByKey(TipoDriver.Name)
                 If TreeView2.Nodes.Count > 1 Then
                     Dim SNodo As TreeNode = nTreeview.Nodes(0)
