@@ -12,7 +12,7 @@ Public Class GetIcon
         Dim hIcon As IntPtr
         Dim iIcon As Int32
         Dim dwAttributes As Int32
-        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=260)> Dim szDisplayName As String
+        <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=MAX_PATH)> Dim szDisplayName As String
         <MarshalAs(UnmanagedType.ByValTStr, sizeconst:=80)> Dim szTypeName As String
     End Structure
 
@@ -44,7 +44,7 @@ Public Class GetIcon
     Private Const LVSIL_NORMAL As Integer = 0
     Private Const LVSIL_SMALL As Integer = 1
     Private Const LVSIL_STATE As Integer = 2
-    Private Shared LVSIL As Integer = 1
+    Private Shared LVSIL As Integer = LVSIL_SMALL
 
     Private Const TV_FIRST As Integer = &H1100   ' TreeView messages
     Private Const TVM_SETIMAGELIST As Integer = (TV_FIRST + 9)
@@ -114,10 +114,10 @@ Public Class GetIcon
             Size = &H700
             ' The slot has to match the icon size asked for: normal for large icons, small
             ' otherwise. SetListView uses whatever the last IndexLV call left here.
-            LVSIL = 0
+            LVSIL = LVSIL_NORMAL
         Else
             Size = &H701
-            LVSIL = 1
+            LVSIL = LVSIL_SMALL
         End If
         Flg = CInt(IIf(IconOpen, SHGFI.SYSICONINDEX Or size Or SHGFI.OPENICON, SHGFI.SYSICONINDEX Or size))
         ReturnValLV = Get_File_Info(PathName, 0, shfi, cbFileInfo, Flg)
